@@ -518,6 +518,7 @@ Public Class Form1
                             Instrument.FirmVer = CByte(ver(0))
                             Instrument.FirmRev = CByte(ver(1))
                             ReadInstrumentsState = ReadInstrumentSequence.ReadFirmDate
+                            ReadRetryCounter = 0
                             Try
                                 BackgroundWorker1.RunWorkerAsync()
                             Catch ex As Exception
@@ -550,6 +551,7 @@ Public Class Form1
                         If e.Result.ToString.Contains("Firm.Date") Then
                             Heading &= e.Result & vbCrLf
                             ReadInstrumentsState = ReadInstrumentSequence.ReadFactoryCalDate
+                            ReadRetryCounter = 0
                             Try
                                 BackgroundWorker1.RunWorkerAsync()
                             Catch ex As Exception
