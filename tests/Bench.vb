@@ -89,6 +89,16 @@ Friend NotInheritable Class Bench
         WaitFor(Function() Shown.Count > before OrElse Form.BtnOpenPort.Enabled)
     End Sub
 
+    ' Connects, opens the calibration panel and confirms the 75 % calibration, then waits for its
+    ' outcome; returns what a scripted peer got after the identification.
+    Public Function Calibrate75() As String
+        Connect()
+        Form.Button5.PerformClick()
+        Form.Button1.PerformClick()
+        WaitFor(Function() Shown.Count = 3)
+        Return String.Join(" ", Received.SkipWhile(Function(command) command <> "GE").Skip(1))
+    End Function
+
     ' Ends the peer, as when the instrument is unplugged.
     Public Sub Kill()
         If Not Peer.HasExited Then Peer.Kill()

@@ -101,10 +101,7 @@ Public Class JobsTests
     <Fact>
     Public Sub Calibrate75_ConfirmsTheValueAndEnablesThe33Point()
         Using bench As New Bench("HD9817T2", "1-20")
-            bench.Connect()
-            bench.Form.Button5.PerformClick()
-            bench.Form.Button1.PerformClick()
-            Bench.WaitFor(Function() bench.Shown.Count = 3)
+            bench.Calibrate75()
             Assert.StartsWith("Calibration at 75% RH|", bench.Shown(1))
             Assert.Equal("Calibration|Calibration at 75% RH done.", bench.Shown(2))
             Assert.True(bench.Form.Button2.Enabled)
@@ -114,10 +111,7 @@ Public Class JobsTests
     <Fact>
     Public Sub Calibrate33_ConfirmsTheValue()
         Using bench As New Bench("HD9817T1", "1-14")
-            bench.Connect()
-            bench.Form.Button5.PerformClick()
-            bench.Form.Button1.PerformClick()
-            Bench.WaitFor(Function() bench.Shown.Count = 3)
+            bench.Calibrate75()
             bench.Form.Button2.PerformClick()
             Bench.WaitFor(Function() bench.Shown.Count = 5)
             Assert.StartsWith("Calibration at 33% RH|", bench.Shown(3))

@@ -18,24 +18,16 @@ Public Class RulesTests
                End Function
     End Function
 
-    Private Shared Function Calibrate75(ByVal bench As Bench) As String
-        bench.Connect()
-        bench.Form.Button5.PerformClick()
-        bench.Form.Button1.PerformClick()
-        Bench.WaitFor(Function() bench.Shown.Count = 3)
-        Return String.Join(" ", bench.Received.SkipWhile(Function(command) command <> "GE").Skip(1))
-    End Function
-
     <Fact>
     Public Sub FirmwareGate_OldWritesAtOnce_NewerAsksForUserModeFirst_ARefusalShowsTheError()
         Using old As New Bench(reply:=Instrument("1-9"))
-            Assert.Matches("^HA75\.0\|[0-9A-F]{12}$", Calibrate75(old))
+            Assert.Matches("^HA75\.0\|[0-9A-F]{12}$", old.Calibrate75())
         End Using
         Using newer As New Bench(reply:=Instrument("1-10", Function(command) If(command = "CAL USER ON", "USER CAL MODE ON", "&")))
-            Assert.Matches("^CAL USER ON HA75\.0\|[0-9A-F]{12}$", Calibrate75(newer))
+            Assert.Matches("^CAL USER ON HA75\.0\|[0-9A-F]{12}$", newer.Calibrate75())
         End Using
         Using refused As New Bench(reply:=Instrument("2-0", Function(command) "ERR"))
-            Assert.Equal("CAL USER ON", Calibrate75(refused))
+            Assert.Equal("CAL USER ON", refused.Calibrate75())
             Assert.Equal("Error|Calibration failed.", refused.Shown(2))
         End Using
     End Sub
