@@ -2,7 +2,7 @@
 
 ' Drives Form1 as a user does: a pseudo-terminal at a port name that Mono lists, with the
 ' instrument stand-in from stubs/ or a scripted peer on the other end; modal windows are
-' recorded ("caption|text") and answered from Answers, OK when it is empty.
+' recorded ("caption|text") and answered OK.
 Friend NotInheritable Class Bench
     Implements IDisposable
 
@@ -10,7 +10,6 @@ Friend NotInheritable Class Bench
     Public ReadOnly Link As String
     Public ReadOnly Form As Form1
     Public ReadOnly Shown As New List(Of String)
-    Public ReadOnly Answers As New Queue(Of DialogResult)
     Public ReadOnly Received As New List(Of String)
     Private ReadOnly Peer As Process
     Private ReadOnly Closer As New Windows.Forms.Timer With {.Interval = 50}
@@ -66,7 +65,7 @@ Friend NotInheritable Class Bench
             If open IsNot Form AndAlso open.Visible AndAlso open.Modal Then
                 Dim message As Object = open.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(open)
                 Shown.Add(open.Text & "|" & If(message, String.Join("|", open.Controls.Cast(Of Control).Select(Function(c) c.Text))))
-                open.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+                open.DialogResult = DialogResult.OK
             End If
         Next
     End Sub
@@ -87,6 +86,12 @@ Friend NotInheritable Class Bench
         Form.ListBox1.SelectedItem = Link
         Form.BtnOpenPort.PerformClick()
         WaitFor(Function() Shown.Count > before OrElse Form.BtnOpenPort.Enabled)
+    End Sub
+
+    ' Presses the measure button and waits for the first reading.
+    Public Sub Measure()
+        Form.BtnMeasure.PerformClick()
+        WaitFor(Function() Form.Label_RH.Text <> "")
     End Sub
 
     ' Connects, opens the calibration panel and confirms the 75 % calibration, then waits for its
