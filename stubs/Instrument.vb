@@ -104,10 +104,8 @@ Module Instrument
     End Sub
 
     Function Measurement() As String
-        If Fahrenheit Then
-            Return (Temperature * 9 / 5 + 32).ToString("0.0", CultureInfo.InvariantCulture) & "°F|" & Humidity.ToString("0.0", CultureInfo.InvariantCulture)
-        End If
-        Return Temperature.ToString("0.0", CultureInfo.InvariantCulture) & "°C|" & Humidity.ToString("0.0", CultureInfo.InvariantCulture)
+        Dim shown As Double = If(Fahrenheit, Temperature * 9 / 5 + 32, Temperature)
+        Return shown.ToString("0.0", CultureInfo.InvariantCulture) & If(Fahrenheit, "°F|", "°C|") & Humidity.ToString("0.0", CultureInfo.InvariantCulture)
     End Function
 
     Sub Send(ByVal ParamArray lines() As String)
