@@ -100,6 +100,7 @@ Public Class Form1
     ''' </summary>
     Private Sub close_measure()
         Timer1.Enabled = False
+        alterna = False
         ReadInstrumentsState = ReadInstrumentSequence.ReadNothing    ' torna a macchina stati senza lettura richiesta
         GroupBox3.Enabled = True ' abilita gruppo selezione porta
         Label_Tempe.Text = ""

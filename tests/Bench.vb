@@ -11,7 +11,8 @@ Friend NotInheritable Class Bench
     Public ReadOnly Form As Form1
     Public ReadOnly Shown As New List(Of String)
     Public ReadOnly Received As New List(Of String)
-    Private ReadOnly Peer As Process
+    Private Peer As Process
+    Private ReadOnly PeerStart As ProcessStartInfo
     Private ReadOnly Closer As New Windows.Forms.Timer With {.Interval = 50}
 
     ' With a reply function the peer is scripted: it gets each command and answers what the
@@ -22,13 +23,13 @@ Friend NotInheritable Class Bench
         Link = "/dev/ttyUSB" & LastPort
         Dim standIn As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "bin", "Instrument.exe")
         Dim address As String = If(reply Is Nothing, "EXEC:""mono " & standIn & " " & model & " " & firmware & """", "STDIO")
-        Peer = Process.Start(New ProcessStartInfo("socat", "pty,rawer,link=" & Link & " " & address) With {
-            .UseShellExecute = False, .RedirectStandardInput = reply IsNot Nothing, .RedirectStandardOutput = reply IsNot Nothing})
+        PeerStart = New ProcessStartInfo("socat", "pty,rawer,link=" & Link & " " & address) With {
+            .UseShellExecute = False, .RedirectStandardInput = reply IsNot Nothing, .RedirectStandardOutput = reply IsNot Nothing}
+        Plug()
         If reply IsNot Nothing Then
             Dim server As New Thread(Sub() Serve(reply)) With {.IsBackground = True}
             server.Start()
         End If
-        WaitFor(Function() File.Exists(Link))
 
         Thread.CurrentThread.CurrentCulture = New CultureInfo(culture)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
@@ -103,6 +104,12 @@ Friend NotInheritable Class Bench
         WaitFor(Function() Shown.Count = 3)
         Return String.Join(" ", Received.SkipWhile(Function(command) command <> "GE").Skip(1))
     End Function
+
+    ' Starts the peer on the link, as when the instrument is plugged in.
+    Public Sub Plug()
+        Peer = Process.Start(PeerStart)
+        WaitFor(Function() File.Exists(Link))
+    End Sub
 
     ' Ends the peer, as when the instrument is unplugged.
     Public Sub Kill()

@@ -171,7 +171,7 @@ Public Class JobsTests
     End Sub
 
     <Fact>
-    Public Sub LostConnection_StopsMeasuringAndClosesThePort()
+    Public Sub LostConnection_StopsMeasuringAndClosesThePortThenOneStartMeasuresAgain()
         Using bench As New Bench()
             bench.Connect()
             bench.Measure()
@@ -180,6 +180,9 @@ Public Class JobsTests
             Assert.Equal("Error|Connection with the instrument lost.", bench.Shown(1))
             Assert.False(bench.Form.SerialPort1.IsOpen OrElse bench.Form.Timer1.Enabled)
             Assert.Equal("START", bench.Form.BtnMeasure.Text)
+            bench.Plug()
+            bench.Connect()
+            bench.Measure()
         End Using
     End Sub
 
