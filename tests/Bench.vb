@@ -115,6 +115,7 @@ Friend NotInheritable Class Bench
     Public Sub Kill()
         If Not Peer.HasExited Then Peer.Kill()
         Peer.WaitForExit()
+        File.Delete(Link)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -125,6 +126,5 @@ Friend NotInheritable Class Bench
         End If
         Closer.Dispose()
         Kill()
-        File.Delete(Link)
     End Sub
 End Class
