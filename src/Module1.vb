@@ -17,7 +17,7 @@ Module Module1
                 manager_language = My.Resources.dizionario_ITA.ToString
             Case "DEU"
                 manager_language = My.Resources.dizionario_GER.ToString
-            Case "ESP", "ESN"
+            Case "ESP", "ESN", "ESM"
                 manager_language = My.Resources.dizionario_SPA.ToString
             Case "FRA"
                 manager_language = My.Resources.dizionario_FR.ToString

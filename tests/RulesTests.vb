@@ -71,6 +71,7 @@ Public Class RulesTests
     <InlineData("it-IT", "CONNETTI")>
     <InlineData("de-DE", "VERBINDEN")>
     <InlineData("es-ES", "CONECTAR")>
+    <InlineData("es-MX", "CONECTAR")>
     <InlineData("fr-FR", "CONNECTER")>
     <InlineData("en-GB", "CONNECT")>
     <InlineData("ja-JP", "CONNECT")>
