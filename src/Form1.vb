@@ -547,8 +547,8 @@ Public Class Form1
                         End If
                     End Try
                 Case ReadInstrumentSequence.ReadFirmDate  ' interroga data rilascio firmware
-                    Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                     Try
+                        Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                         If e.Result.ToString.Contains("Firm.Date") Then
                             Heading &= e.Result & vbCrLf
                             ReadInstrumentsState = ReadInstrumentSequence.ReadFactoryCalDate
@@ -580,8 +580,8 @@ Public Class Form1
                         End If
                     End Try
                 Case ReadInstrumentSequence.ReadFactoryCalDate
-                    Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                     Try
+                        Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                         If e.Result.ToString.Contains("F cal:") Then
                             ' The text from the tenth character on is converted to Date using the
                             ' current culture. If the conversion fails, it throws into the retry
@@ -619,8 +619,8 @@ Public Class Form1
                         End If
                     End Try
                 Case ReadInstrumentSequence.ReadUserCalDate
-                    Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                     Try
+                        Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                         If e.Result.ToString.Contains("U cal:") Then
                             Instrument.UserCalDate = e.Result.ToString.Substring(9)
                             Heading &= e.Result & vbCrLf

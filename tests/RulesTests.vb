@@ -38,6 +38,8 @@ Public Class RulesTests
         Dim failTwice As Func(Of String, String) = Instrument("1-9")
         Using bench As New Bench(reply:=Function(command)
                                             tries(command) = If(tries.ContainsKey(command), tries(command), 0) + 1
+                                            ' Each step fails twice; the date steps once by giving no reply at all.
+                                            If tries(command) = 2 AndAlso "G4 GD GE".Contains(command) Then Return Nothing
                                             Return If(tries(command) <= 2, "?", failTwice(command))
                                         End Function)
             bench.Connect()
