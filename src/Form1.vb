@@ -749,6 +749,17 @@ Public Class Form1
                         MessageBox.Show(TXT_LABEL(39), TXT_LABEL(40), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
                 Case ReadInstrumentSequence.ReadMeasure     ' interroga lettura variabile
+                    ' This restart keeps measurement going for index 0 and 1. The loop ends once
+                    ' the state is no longer ReadMeasure, because a pass in any other state
+                    ' restarts nothing. It comes before the reply is read, so a timeout or a
+                    ' reply that fails below doesn't end the loop.
+                    If Instrument.name = TabellaNomeStrumento(0) Or Instrument.name = TabellaNomeStrumento(1) Then
+                        Try
+
+                            BackgroundWorker1.RunWorkerAsync()  ' Leggi valore
+                        Catch ex As Exception
+                        End Try
+                    End If
                     Dim b As String
                     b = e.Result
                     Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
@@ -776,16 +787,6 @@ Public Class Form1
 
                     End If
 
-                    ' This restart keeps measurement going for index 0 and 1. The loop ends once
-                    ' the state is no longer ReadMeasure, because a pass in any other state
-                    ' restarts nothing.
-                    If Instrument.name = TabellaNomeStrumento(0) Or Instrument.name = TabellaNomeStrumento(1) Then
-                        Try
-
-                            BackgroundWorker1.RunWorkerAsync()  ' Leggi valore
-                        Catch ex As Exception
-                        End Try
-                    End If
             End Select
         Catch ex As Exception
             Label_Tempe.Text = ""

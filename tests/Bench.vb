@@ -118,6 +118,12 @@ Friend NotInheritable Class Bench
         File.Delete(Link)
     End Sub
 
+    ' Sends the peer a signal: STOP holds its lines back, as an instrument that falls silent; CONT
+    ' lets them through again.
+    Public Sub Signal(ByVal name As String)
+        Process.Start("kill", "-" & name & " " & Peer.Id).WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Form.IsDisposed Then
             Form.Timer1.Stop()

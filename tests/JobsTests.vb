@@ -92,6 +92,11 @@ Public Class JobsTests
             bench.Measure()
             Assert.Equal("23.5", bench.Form.Label_Tempe.Text)
             Assert.Equal("45.0", bench.Form.Label_RH.Text)
+            ' A silent spell longer than the read timeout blanks the readings; measuring goes on.
+            bench.Signal("STOP")
+            Bench.WaitFor(Function() bench.Form.Label_RH.Text = "")
+            bench.Signal("CONT")
+            Bench.WaitFor(Function() bench.Form.Label_RH.Text = "45.0")
             bench.Form.BtnMeasure.PerformClick()
         End Using
     End Sub
