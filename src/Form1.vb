@@ -786,7 +786,6 @@ Public Class Form1
                         Label_RH.Text = parser(1)
 
                     End If
-
             End Select
         Catch ex As Exception
             Label_Tempe.Text = ""
