@@ -86,12 +86,10 @@ Public Class Form1
     ' Funzione che formatta il valore del parametro orario nella stringa oraria 
     ' Tempo in esadecimmale -> YYMMDDHHMMSS
     Public Function formatta_orario(ByVal orario As Date) As String
-        Dim outValue As String
         ' Each field is written as two uppercase hex digits, with the year counted from 2000. For
         ' example, a year offset of 24 gives "18", month 12 gives "0C" and minute 59 gives "3B".
         ' The result is twelve characters only while each field stays in the range 0–255.
-        outValue = Format((orario.Year - 2000), "X2") & Format(orario.Month, "X2") & Format(orario.Day, "X2") & Format(orario.Hour, "X2") & Format(orario.Minute, "X2") & Format(orario.Second, "X2")
-        Return outValue
+        Return Format((orario.Year - 2000), "X2") & Format(orario.Month, "X2") & Format(orario.Day, "X2") & Format(orario.Hour, "X2") & Format(orario.Minute, "X2") & Format(orario.Second, "X2")
     End Function
 
     ''' <summary>
@@ -146,8 +144,6 @@ Public Class Form1
 
         Refresh_Com_List()
 
-        Dim tempo As String
-        tempo = DateTime.Now
         ToolStripStatusLabel1.Text = DateTime.Now
 
     End Sub
@@ -254,11 +250,10 @@ Public Class Form1
 
     Private Sub MisuraCalibrazione()
 
-        Dim inverti As Boolean = True
         fg_start = True
         ' Xor with True flips the flag, so clicks alternate between starting and stopping
         ' measurement.
-        alterna = alterna Xor inverti      ' Effettua complemento digitale di alterna
+        alterna = alterna Xor True      ' Effettua complemento digitale di alterna
         If alterna = True Then
             ReadInstrumentsState = ReadInstrumentSequence.ReadMeasure
             GroupBox3.Enabled = False ' disabilita gruppo selezione porta
@@ -691,10 +686,7 @@ Public Class Form1
                     ' timeout leads to the confirmation, which shows the requested value.
                     ReadInstrumentsState = ReadInstrumentSequence.ReadNothing
 
-                    Dim str1, str2 As String
-                    str1 = CStr(NumericUpDown1.Value)
-                    str2 = TXT_LABEL(34) & str1 & TXT_LABEL(35)
-                    MessageBox.Show(str2, TXT_LABEL(36))
+                    MessageBox.Show(TXT_LABEL(34) & NumericUpDown1.Value & TXT_LABEL(35), TXT_LABEL(36))
                 Case ReadInstrumentSequence.EnableCalRh33   ' abilita calibrazione
                     Debug.WriteLine(e.Result.ToString)
                     If e.Result.ToString = "USER CAL MODE ON" Then
@@ -711,10 +703,7 @@ Public Class Form1
                 Case ReadInstrumentSequence.WriteCalRh33        ' invio calibrazione HB
                     Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                     ReadInstrumentsState = ReadInstrumentSequence.ReadNothing
-                    Dim str1, str2 As String
-                    str1 = CStr(NumericUpDown2.Value)
-                    str2 = TXT_LABEL(34) & str1 & TXT_LABEL(35)
-                    MessageBox.Show(str2, TXT_LABEL(36))
+                    MessageBox.Show(TXT_LABEL(34) & NumericUpDown2.Value & TXT_LABEL(35), TXT_LABEL(36))
                 Case ReadInstrumentSequence.EnableUnitSi
                     Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                     If e.Result.ToString = "USER CAL MODE ON" Then
@@ -760,13 +749,11 @@ Public Class Form1
                         Catch ex As Exception
                         End Try
                     End If
-                    Dim b As String
-                    b = e.Result
                     Debug.WriteLine(e.Result.ToString & " " & My.Computer.Clock.TickCount.ToString)
                     Dim parser As String()
                     ' A reply without "|" has no parser(1). The resulting exception lands in the
                     ' outer Catch, which blanks both labels.
-                    parser = Split(b, "|")
+                    parser = Split(e.Result, "|")
                     ' estrai temperatura
                     If BtnMeasure.Text = TXT_LABEL(21) Then
                         Label_Tempe.Text = parser(0)
@@ -794,10 +781,9 @@ Public Class Form1
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        Dim inverti As Boolean = True
         ' Each click swaps Panel1 and Panel2. Both are placed at the same spot to the right of
         ' Panel3.
-        alterna_cal_mis = alterna_cal_mis Xor inverti
+        alterna_cal_mis = alterna_cal_mis Xor True
         If alterna_cal_mis = True Then
             Panel2.Location = New Point(Panel3.Width + Panel3.Location.X + 10, Panel3.Location.Y)
             Panel2.Visible = True
